@@ -1,0 +1,6 @@
+Namespace Cylaza.Mediware.CAS.Core
+
+    Public Class GenFunction
+    End Class
+
+End Namespace
