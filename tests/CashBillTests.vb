@@ -1,12 +1,15 @@
 ' Asks the running site (bash run.sh) for the cash bill of the bill in bill.sql.
 Public Class CashBillTests
 
-    Private Shared Function Fetch(ByVal query As String) As String
+    Shared Sub New()
         Using con As New NpgsqlConnection("Host=localhost;Database=cas;Username=cas;Password=cas")
             con.Open()
             Dim cmd As New NpgsqlCommand(IO.File.ReadAllText("../../../bill.sql"), con)
             cmd.ExecuteNonQuery()
         End Using
+    End Sub
+
+    Private Shared Function Fetch(ByVal query As String) As String
         Return New Net.WebClient().DownloadString("http://127.0.0.1:8080/OP/TestMatrixPrint.aspx?" & query)
     End Function
 
