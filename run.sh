@@ -2,7 +2,7 @@
 # Starts the cash bill site on 127.0.0.1:8080: PostgreSQL, fastcgi-mono-server4 and nginx; logs go to log/.
 set -e
 cd "$(dirname "$0")"
-command -v fastcgi-mono-server4 nginx pg_ctlcluster >/dev/null ||
+dpkg -s mono-fastcgi-server4 nginx-light postgresql >/dev/null 2>&1 ||
   { apt-get update && apt-get install -y mono-fastcgi-server4 nginx-light postgresql; }
 service postgresql start
 if ! su postgres -c "psql -lqt" | grep -qw cas; then

@@ -17,6 +17,7 @@ Public Class OP_TestMatrixPrint
         Dim lHospitalDto As New Cylaza.Mediware.CAS.Core.HospitalDto
         Dim gen As New GenFunction
         Dim hservice As New Cylaza.Mediware.CAS.Domain.HospitalBLL
+        lHospitalDto = hservice.GetHospital()
         Dim NoDecimal As Decimal = Convert.ToDecimal(lHospitalDto.HospitalDecimal)
         Dim srno As Integer = 0
         Dim rp_slno As String = Request("rpcslno")

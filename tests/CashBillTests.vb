@@ -19,9 +19,9 @@ Public Class CashBillTests
         Assert.Contains("Token No. : 17          BILL NO. : OPB/2026/88", bill)
         Assert.Contains("Patient No. : P-0451          Date : 14/12/2026 03:05:09 PM", bill)
         Assert.Contains("Patient Name : ANITA RAO          Address : 12 Lake Road,Kochi", bill)
-        Assert.Contains("CONSULTATION                    250" & Environment.NewLine, bill)
-        Assert.Contains("BLOOD SUGAR                    120" & Environment.NewLine, bill)
-        Assert.Contains("Net Amount :      370", bill)
+        Assert.Contains("CONSULTATION                    250.00" & Environment.NewLine, bill)
+        Assert.Contains("BLOOD SUGAR                    120.50" & Environment.NewLine, bill)
+        Assert.Contains("Net Amount :      370.50", bill)
     End Sub
 
     <Fact>
