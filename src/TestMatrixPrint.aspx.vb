@@ -24,8 +24,8 @@ Public Class OP_TestMatrixPrint
         Dim vsn_slno As String = Request("ptno")
         Dim grandtotal As Decimal
         Dim netamount As Decimal
-        Dim totaldis As Decimal
-        Dim qtotalamount As Decimal
+        Dim grossamount As Decimal
+        Dim discountamount As Decimal
 
 
         dtRegRpt = ser.OPRegistrationPrint(rp_slno, vsn_slno, "")
@@ -37,15 +37,15 @@ Public Class OP_TestMatrixPrint
             stbindent.AppendLine(Space(10) & "Patient Name : " & dtRegRpt.Rows(0)("PTC_NAME").ToString + Space(10) + "Address : " + dtRegRpt.Rows(0)("PTC_LOADD1").ToString + "," + dtRegRpt.Rows(0)("ptc_loadd3").ToString)
             stbindent.AppendLine("---------------------------------------------------")
             stbindent.AppendLine(Space(10) & "Description " + Space(20) & "Amount " + Space(10))
-            totaldis = 0
+            grossamount = 0
             netamount = 0
             grandtotal = 0
             Dim rowToprint As DataRow
             For Each rowToprint In dtRegRpt.Select()
                 srno = srno + 1
                 stbindent.AppendLine(Space(10) + rowToprint("pdc_desc").ToString + Space(20) + FormatNumber(IIf(Convert.ToDouble(rowToprint("rpn_netamt")) <> 0, Convert.ToDouble(rowToprint("rpn_netamt").ToString), 0), NoDecimal))
-                totaldis = totaldis + Convert.ToDecimal(IIf(Convert.ToDecimal(rowToprint("rpn_groamt")) <> 0, Convert.ToDecimal(rowToprint("rpn_groamt").ToString), 0))
-                qtotalamount = qtotalamount + Convert.ToDecimal(IIf(Convert.ToDecimal(rowToprint("rpn_disamt")) <> 0, Convert.ToDecimal(rowToprint("rpn_disamt").ToString), 0))
+                grossamount = grossamount + Convert.ToDecimal(IIf(Convert.ToDecimal(rowToprint("rpn_groamt")) <> 0, Convert.ToDecimal(rowToprint("rpn_groamt").ToString), 0))
+                discountamount = discountamount + Convert.ToDecimal(IIf(Convert.ToDecimal(rowToprint("rpn_disamt")) <> 0, Convert.ToDecimal(rowToprint("rpn_disamt").ToString), 0))
                 netamount = netamount + Convert.ToDecimal(IIf(Convert.ToDecimal(rowToprint("rpn_netamt")) <> 0, Convert.ToDecimal(rowToprint("rpn_netamt").ToString), 0))
             Next
             stbindent.AppendLine("---------------------------------------------------")
